@@ -367,7 +367,7 @@ Public Class Connect
             qcpf.Source = source
             qcpf.Language = lang
             qcpf.QuickCodeList = possiblysensibleCodeSnippets
-            If qcpf.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If qcpf.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 nominatedCodeSnippet = qcpf.QuickCode
             Else
                 nominatedCodeSnippet = Nothing
@@ -450,7 +450,7 @@ Public Class Connect
             ' in three an unregistered copy asks to register.
             If New Random().Next(NAG_SCREEN_INTERVAL) = 0 Then
                 If Not QuickCodeLib.QuickCodeConfig.IsRegistered Then
-                    If MessageBox.Show("This is an unregistered copy of QuickCode 2005! Would you like to register it now?", "QuickCode 2005", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
+                    If MessageBox.Show("This is an unregistered copy of QuickCode 2005! Would you like to register it now?", "QuickCode 2005", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = System.Windows.Forms.DialogResult.Yes Then
                         ShowRegisterDialog()
                     End If
                 End If
