@@ -21,7 +21,7 @@ Public Class Connect
     Private WithEvents editForm As EditForm
     Private WithEvents TextEvents As TextEditorEvents
     Private m_connectMode As Extensibility.ext_ConnectMode
-    Private exceptionHandler As New ALROTRA.Util.ExceptionHandler()
+    Private exceptionHandler As ALROTRA.Util.ExceptionHandler = New QCExceptionHandler()
 
     Public Const NAG_SCREEN_INTERVAL As Integer = 3
     Private numInsertions As Integer
@@ -230,7 +230,9 @@ Public Class Connect
                         newEditForm.QuickCodeList = m_quickCodeList
                         newEditForm.ExceptionHandler = exceptionHandler
 
+                        editForm = newEditForm
                         newEditForm.ShowDialog()
+                        editForm = Nothing
                     Else
                         editForm.Activate()
                     End If

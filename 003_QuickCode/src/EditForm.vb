@@ -136,6 +136,7 @@ Friend Class EditForm
         ' Create new QuickCode
         Try
             Dim quickCodeDetailsForm As New QuickCode.QuickCodeDetailsForm()
+            quickCodeDetailsForm.ExceptionHandler = ExceptionHandler
             ' A new entry starts with an empty description and pattern and a priority of 50.
             quickCodeDetailsForm.QuickCode = New QuickCodeLib.QuickCode("", "", 50)
             If quickCodeDetailsForm.ShowDialog(Me) = DialogResult.OK Then
