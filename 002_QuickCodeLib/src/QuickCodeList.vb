@@ -204,7 +204,8 @@ Public Class QuickCodeList
     Public Sub CopyToClipBoard()
         'copy to memory stream
         Dim stream As MemoryStream = New MemoryStream()
-        Dim xmlWriter As XmlTextWriter = New XmlTextWriter(stream, System.Text.Encoding.UTF8)
+        ' Without a byte order mark, which would stand before the XML in the clipboard text.
+        Dim xmlWriter As XmlTextWriter = New XmlTextWriter(stream, New System.Text.UTF8Encoding(False))
         xmlWriter.Formatting = Formatting.Indented
         xmlWriter.Indentation = 2
 
