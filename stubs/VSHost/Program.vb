@@ -9,6 +9,9 @@ Public Module Program
 
     <STAThread()>
     Public Function Main(ByVal args As String()) As Integer
+        ' As the IDE does, an error left unhandled in one of the add-in's windows is reported and
+        ' the host goes on: here, a link that no browser can open.
+        AddHandler System.Windows.Forms.Application.ThreadException, Sub(sender, e) Console.Error.WriteLine(e.Exception.Message)
         Dim host As New HostDTE()
         If args.Length >= 2 Then host.Open(args(0))
 
