@@ -1,5 +1,3 @@
-using System.ComponentModel;
-
 namespace ALROTRA.Util
 {
 	/// <summary>
@@ -47,7 +45,7 @@ namespace ALROTRA.Util
 		{
 			if (StringUtil.IsEmpty(member))
 				return listItem;
-			return TypeDescriptor.GetProperties(listItem)[member].GetValue(listItem);
+			return ReflectionUtil.GetPropertyDescriptor(listItem, member).GetValue(listItem);
 		}
 
 		public override string ToString()

@@ -41,11 +41,11 @@ Namespace Syncfusion.Windows.Forms.Edit
             ClearUndo()
         End Sub
 
+        ''' <summary>
+        ''' Colouring is rendering, which the stand-in does not do.
+        ''' </summary>
         Public Sub ResetColoring(ByVal language As Implementation.Config.ConfigLanguage)
-            m_language = language
         End Sub
-
-        Private m_language As Implementation.Config.ConfigLanguage
 
         Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
         End Sub
