@@ -48,13 +48,12 @@ namespace ALROTRA.Util
 		public static void MoveFileToFolder(string fullName, string destFolder)
 		{
 			string destName = Path.Combine(destFolder, Path.GetFileName(fullName));
-			// The existing destination is deleted first because File.Move will not overwrite.
-			if(File.Exists(destName))
+			// The existing destination is deleted first because File.Move will not overwrite; it is
+			// kept when the source is missing or is that same file.
+			if(File.Exists(destName) && File.Exists(fullName) && Path.GetFullPath(destName) != Path.GetFullPath(fullName))
 				File.Delete(destName);
 			if(! Directory.Exists(destFolder))
 				Directory.CreateDirectory(destFolder);
-			// If the source is missing or the move fails, any earlier destination file is already
-			// gone.
 			File.Move(fullName, destName);
 		}
 

@@ -108,13 +108,13 @@ namespace ALROTRA.Util
             if (UnwrapListItem != null)
                 UnwrapListItem(this, e);
             // A handler's result wins. Otherwise a FormattableListItem is unwrapped, and any other
-            // value passes through as null.
+            // value passes through as it is.
             if (e.ListItem != null)
                 return e.ListItem;
             else if (e.ListItemWrapper is FormattableListItem)
                 return ((FormattableListItem)e.ListItemWrapper).ListItem;
             else
-                return e.ListItem;
+                return e.ListItemWrapper;
         }
 
         #region Property Descriptor Mapping
@@ -143,7 +143,9 @@ namespace ALROTRA.Util
         /// <returns>The wrapper property corresponding to the underlying list's property</returns>
         private PropertyDescriptor MapListProperty(PropertyDescriptor listProperty)
         {
-            // A null SortProperty throws here because its Name is read.
+            // An unsorted list has no sort property, which maps to none.
+            if (listProperty == null)
+                return null;
             if (listProperty.Name == displayMember)
                 return ReflectionUtil.GetPropertyDescriptor(this, WrapperDisplayMember);
             else if (listProperty.Name == valueMember)

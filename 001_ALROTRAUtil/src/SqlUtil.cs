@@ -87,11 +87,12 @@ namespace ALROTRA.Util
 			{
 				if (cmd.Parameters[ii].SourceColumn == primaryKeyFieldName)
 				{
-					// For UPDATE the key first appears among the SET parameters, so the second
-					// match is the WHERE one; DELETE has no SET list, so the first match is taken.
+					// For UPDATE a key in the SET list appears there first, so a second match is the
+					// WHERE one; DELETE has no SET list, and an identity key is left out of it, so
+					// then the first match is the WHERE one.
+					keyIndex = ii;
 					if (isFirst || cmd.CommandText.IndexOf("DELETE") >= 0 )
 					{
-						keyIndex = ii;
 						break;
 					}
 					isFirst = true;
@@ -243,14 +244,14 @@ namespace ALROTRA.Util
 				case SqlDbType.Timestamp: 
 				case SqlDbType.VarBinary: return typeof(System.Byte[]);
 				case SqlDbType.Bit: return typeof(bool);
-				case SqlDbType.Char: 
-				case SqlDbType.NChar: return typeof(char);
 				case SqlDbType.DateTime: 
 				case SqlDbType.SmallDateTime: return typeof(System.DateTime);
 				case SqlDbType.Decimal: 
 				case SqlDbType.Money: 
 				case SqlDbType.SmallMoney: return typeof(decimal);
 				case SqlDbType.Float: return typeof(double);
+				case SqlDbType.Char: 
+				case SqlDbType.NChar: 
 				case SqlDbType.Text: 
 				case SqlDbType.NText: 
 				case SqlDbType.NVarChar: 

@@ -81,6 +81,12 @@ namespace ALROTRA.Util.Tests
 			Assert.Equal(SqlDbType.Int, cmd.Parameters["@p3"].SqlDbType);
 			Assert.Equal(4, cmd.Parameters.Count);
 
+			SqlCommand update = new SqlCommand("UPDATE [People] SET [Name] = @p1 WHERE (([ID] = @p2) AND ([Name] = @p3))");
+			update.Parameters.Add(new SqlParameter("@p1", SqlDbType.VarChar, 10, "Name"));
+			update.Parameters.Add(new SqlParameter("@p2", SqlDbType.Int, 4, "ID"));
+			update.Parameters.Add(new SqlParameter("@p3", SqlDbType.VarChar, 10, "Name"));
+			Assert.Equal("UPDATE [People] SET [Name] = @p1 WHERE (ID = @p2)", SqlUtil.StripConcurrencyCheckParams(update, "ID").CommandText);
+
 			SqlCommand proc = SqlUtil.SqlCommandStoredProc("GetPeople", null);
 			Assert.Equal(CommandType.StoredProcedure, proc.CommandType);
 		}

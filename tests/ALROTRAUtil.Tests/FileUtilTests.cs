@@ -25,6 +25,11 @@ namespace ALROTRA.Util.Tests
 				FileUtil.MoveFileToFolder(Path.Combine(root, "a", "Find.Me"), dest);
 				Assert.Equal("new", File.ReadAllText(Path.Combine(dest, "Find.Me")));
 				Assert.False(File.Exists(Path.Combine(root, "a", "Find.Me")));
+
+				FileUtil.MoveFileToFolder(Path.Combine(dest, "Find.Me"), dest);
+				Assert.Equal("new", File.ReadAllText(Path.Combine(dest, "Find.Me")));
+				Assert.Throws<FileNotFoundException>(() => FileUtil.MoveFileToFolder(Path.Combine(root, "a", "Find.Me"), dest));
+				Assert.True(File.Exists(Path.Combine(dest, "Find.Me")));
 			}
 			finally
 			{

@@ -35,6 +35,7 @@ namespace ALROTRA.Util.Tests
 				Assert.Equal(view[n++], item.ListItem);
 			Assert.Equal(2, n);
 			Assert.NotNull(list.GetItemProperties(null).Find("Name", false));
+			Assert.Null(list.SortProperty);
 		}
 
 		[Fact]
