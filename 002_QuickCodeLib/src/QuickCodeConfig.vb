@@ -34,6 +34,7 @@ Public Class QuickCodeConfig
 
             currentIsHotKeyRequired = Not (i = 0)
             currentRegistrationInfo = cSubKey.GetValue("RegistrationInfo")
+            cSubKey.Close()
         End If
     End Sub
 
@@ -55,6 +56,7 @@ Public Class QuickCodeConfig
         If Not currentRegistrationInfo Is Nothing Then
             cSubKey.SetValue("RegistrationInfo", currentRegistrationInfo)
         End If
+        cSubKey.Close()
     End Sub
 
     ''' <summary>

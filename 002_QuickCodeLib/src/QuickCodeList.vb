@@ -197,7 +197,7 @@ Public Class QuickCodeList
             Return MyBase.GetValueList()(index)
         End Get
         Set(ByVal Value As QuickCode)
-            MyBase.Item(index) = Value
+            MyBase.SetByIndex(index, Value)
         End Set
     End Property
 
@@ -231,6 +231,7 @@ Public Class QuickCodeList
         If text.StartsWith("<SOAP-ENV:Envelope") Then
             Dim formatter As SoapFormatter = New SoapFormatter()
             formatter.AssemblyFormat = System.Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple
+            formatter.Binder = New QuickCodeListBinder()
 
             Dim stream As System.IO.MemoryStream = New MemoryStream( _
                 System.Text.Encoding.UTF8.GetBytes(text.Trim()))
@@ -271,4 +272,21 @@ Public Class QuickCodeList
     Public Function QuickCodes() As IEnumerable
         Return MyBase.Values
     End Function
+
+    ''' <summary>
+    ''' Lets the SOAP form on the clipboard make only the types that a QuickCodeList is made of.
+    ''' </summary>
+    Private Class QuickCodeListBinder
+        Inherits System.Runtime.Serialization.SerializationBinder
+
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            For Each allowed As Type In New Type() {GetType(QuickCodeList), GetType(QuickCode), GetType(Expansion), _
+                GetType(ArrayList), GetType(Comparer), GetType(System.Globalization.CompareInfo)}
+                If allowed.FullName = typeName Then
+                    Return allowed
+                End If
+            Next
+            Throw New System.Runtime.Serialization.SerializationException("Type not allowed on the clipboard: " & typeName)
+        End Function
+    End Class
 End Class

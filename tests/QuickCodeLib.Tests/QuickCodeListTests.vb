@@ -44,6 +44,11 @@ Public Class QuickCodeListTests
         Assert.Equal("TRY", qc.Description)
         Assert.Equal(50, qc.Priority)
         Assert.Equal("try {}", qc("C#"))
+
+        qc = New QuickCode("Try", "try", 70)
+        list(1) = qc
+        Assert.Same(qc, list(1))
+        Assert.Equal(2, list.Count)
     End Sub
 
     <Fact>
@@ -63,5 +68,25 @@ Public Class QuickCodeListTests
 
         Windows.Forms.Clipboard.SetDataObject("<SOAP-ENV:Envelope>broken", True)
         Assert.Throws(Of ApplicationException)(Function() pasted.PasteFromClipBoard())
+
+        stream = New MemoryStream()
+        formatter.Serialize(stream, New Marker())
+        Windows.Forms.Clipboard.SetDataObject(Text.Encoding.UTF8.GetString(stream.ToArray()), True)
+        Assert.Throws(Of ApplicationException)(Function() pasted.PasteFromClipBoard())
+        Assert.False(Marker.Made)
+    End Sub
+End Class
+
+''' <summary>
+''' Another program's object on the clipboard, which records whether it was made.
+''' </summary>
+<Serializable()>
+Public Class Marker
+    Implements Runtime.Serialization.IDeserializationCallback
+
+    Public Shared Made As Boolean
+
+    Public Sub OnDeserialization(ByVal sender As Object) Implements Runtime.Serialization.IDeserializationCallback.OnDeserialization
+        Made = True
     End Sub
 End Class
