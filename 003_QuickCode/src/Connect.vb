@@ -233,6 +233,7 @@ Public Class Connect
                         editForm = newEditForm
                         newEditForm.ShowDialog()
                         editForm = Nothing
+                        newEditForm.Dispose()
                     Else
                         editForm.Activate()
                     End If

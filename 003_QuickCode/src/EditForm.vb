@@ -271,7 +271,8 @@ Friend Class EditForm
         ' Ask to save if we must save
         Try
             If m_bMustSave Then
-                ' Yes saves and closes, No discards and closes, and Cancel keeps the window open.
+                ' Yes saves and closes, No discards and closes, and Cancel, or a save that
+                ' fails, keeps the window open.
                 Select Case MsgBox("You have made changes. Save these changes?", MsgBoxStyle.Question Or MsgBoxStyle.OkCancel Or MsgBoxStyle.YesNoCancel, "QuickCode Editor")
                     Case MsgBoxResult.Yes
                         m_quickCodeList.SaveList()
@@ -284,6 +285,7 @@ Friend Class EditForm
             End If
         Catch ex As Exception
             m_exceptionHandler.Handle("Could not handle EditForm Closing event", ex)
+            e.Cancel = True
         End Try
     End Sub
 

@@ -34,6 +34,7 @@ Partial Public Class ExceptionForm
             ' at 237.6.
             Dim sz As SizeF = New SizeF(CType(messageTextBox.ClientSize.Width * 0.9F, Single), 2000)
             Dim newSize As SizeF = g.MeasureString(messageTextBox.Text, messageTextBox.Font, sz)
+            g.Dispose()
             ' Pad the measured height by 10%, e.g. 13 becomes 14.
             messageTextBox.ClientSize = New Size(messageTextBox.ClientSize.Width, CType(newSize.Height * 1.1, Integer))
 

@@ -63,8 +63,28 @@ Public Class EditorTests
                         f.DialogResult = DialogResult.OK
                         Return True
                     End Function)
+        ' A save that fails on closing keeps the window open with the changes.
+        Dim listFile As String = Path.Combine(m_folder, "QuickCode", "QuickCode.xml")
         m_steps.Add(Function(f)
                         If f.Name <> "EditForm" Then Return False
+                        File.Move(listFile, listFile & ".bak")
+                        Directory.CreateDirectory(listFile)
+                        f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
+                        Return True
+                    End Function)
+        m_steps.Add(Function(f)
+                        If f.Name = "EditForm" OrElse Not f.Modal Then Return False
+                        f.DialogResult = DialogResult.Yes
+                        Return True
+                    End Function)
+        m_steps.Add(Function(f)
+                        If f.Name <> "ExceptionForm" Then Return False
+                        f.Close()
+                        Return True
+                    End Function)
+        m_steps.Add(Function(f)
+                        If f.Name <> "EditForm" Then Return False
+                        Directory.Delete(listFile)
                         Click(f, "OKButton")
                         Return True
                     End Function)
