@@ -47,39 +47,39 @@ Public Class Connect
     End Sub
 
     Private Sub InitializeAddIn()
-        Const ADDIN_NAME As String = "QuickCode.xml"
+        Const LIST_FILE_NAME As String = "QuickCode.xml"
 
         Dim appDataDir As String = Path.Combine( _
             Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), _
             "QuickCode")
 
-        Dim filenameOfSettings As String = Path.Combine(appDataDir, ADDIN_NAME)
-        Dim answerOfSettings As New FileInfo(filenameOfSettings)
+        Dim filenameOfSettings As String = Path.Combine(appDataDir, LIST_FILE_NAME)
+        Dim settingsFile As New FileInfo(filenameOfSettings)
 
-        If answerOfSettings.Exists() Then
+        If settingsFile.Exists() Then
             m_quickCodeList.Filename = filenameOfSettings
         Else
             Dim dirAppData As New DirectoryInfo(appDataDir)
-            Dim directorySuccessFlag As Boolean = True
+            Dim directoryCreated As Boolean = True
             Try
                 dirAppData.Create()
             Catch ex As Exception
-                directorySuccessFlag = False
+                directoryCreated = False
                 MsgBox("Could not create QuickCode folder in '" & appDataDir & "': " & ex.Message, MsgBoxStyle.Critical, "QuickCode")
             End Try
 
             Dim addinDir As String = Path.GetDirectoryName(Assembly.GetExecutingAssembly.Location)
             Dim filenameOfDefaultSettings As String = Path.Combine(addinDir, "QuickCodeDefault.xml")
-            Dim answerOfDefaultSettings As New FileInfo(filenameOfDefaultSettings)
+            Dim defaultSettingsFile As New FileInfo(filenameOfDefaultSettings)
 
-            If answerOfDefaultSettings.Exists() Then
+            If defaultSettingsFile.Exists() Then
                 m_quickCodeList.Filename = filenameOfDefaultSettings
                 Try
                     m_quickCodeList.LoadList()
                     m_quickCodeList.Filename = filenameOfSettings
                     ' Saving is attempted only if the QuickCode folder exists. A failed load
                     ' or save of the defaults is silently ignored.
-                    If directorySuccessFlag Then
+                    If directoryCreated Then
                         m_quickCodeList.SaveList()
                     End If
                 Catch
@@ -93,7 +93,7 @@ Public Class Connect
         QuickCodeLib.QuickCodeConfig.LoadFromRegistry()
 
         With addInInstance
-            Dim menuitemThatIsInsertingCode As Command = Nothing
+            Dim insertCommand As Command = Nothing
             Dim failed As Boolean = False
 
             Try
@@ -103,7 +103,7 @@ Public Class Connect
             End Try
 
             Try
-                menuitemThatIsInsertingCode = AddCommand(addInInstance, "Tools", "InsertQuickCode", "Insert QuickCode", "Insert QuickCode into current editor window", 104, vsCommandStyle.vsCommandStylePictAndText)
+                insertCommand = AddCommand(addInInstance, "Tools", "InsertQuickCode", "Insert QuickCode", "Insert QuickCode into current editor window", 104, vsCommandStyle.vsCommandStylePictAndText)
             Catch ex As Exception
                 exceptionHandler.Handle("Failed to add Insert QuickCode-command: " & ex.Message, ex.InnerException)
                 failed = True
@@ -112,7 +112,7 @@ Public Class Connect
             ' The keybinding is only attempted when the insert command was obtained.
             If Not failed Then
                 Try
-                    AddKeybindingToCommand(menuitemThatIsInsertingCode, "Text Editor::alt+q")
+                    AddKeybindingToCommand(insertCommand, "Text Editor::alt+q")
                 Catch ex As Exception
                     MessageBox.Show("The shortcut Alt+Q could not be added to the current keyboard mapping scheme." & _
                         Environment.NewLine & Environment.NewLine & _
@@ -205,11 +205,11 @@ Public Class Connect
             ' A binding is only set when the command has none, so a shortcut the user mapped
             ' is never overwritten. A failure here reaches the caller, which asks the user to
             ' save the keyboard scheme under another name.
-            Dim obj As Object() = CType(commandObj.Bindings, Object())
-            If obj.Length = 0 Then
-                obj = New Object(0) {}
-                obj(0) = keyBinding
-                commandObj.Bindings = CType(obj, Object())
+            Dim bindings As Object() = CType(commandObj.Bindings, Object())
+            If bindings.Length = 0 Then
+                bindings = New Object(0) {}
+                bindings(0) = keyBinding
+                commandObj.Bindings = bindings
             End If
         End If
     End Sub
@@ -294,13 +294,13 @@ Public Class Connect
         Dim source As String
 
         If interactive Then
-            Dim li As Integer = selection.AnchorPoint.Line
-            Dim li2 As Integer = selection.BottomPoint.Line
+            Dim anchorLine As Integer = selection.AnchorPoint.Line
+            Dim bottomLine As Integer = selection.BottomPoint.Line
 
             ' A selection spanning several lines is rejected, since only one line can hold the
             ' abbreviation.
-            If li = li2 Then
-                Line = li
+            If anchorLine = bottomLine Then
+                Line = anchorLine
             Else
                 Beep()
                 Exit Sub
@@ -315,9 +315,7 @@ Public Class Connect
         Dim indentationPart As String = sourceWithIndentation.Substring(0, sourceWithIndentation.Length - sourceWithIndentation.TrimStart().Length)
         source = sourceWithIndentation.TrimStart()
 
-        Dim needsToPopupLists As Boolean = False
-
-        Dim possiblysensibleCodeSnippets As New QuickCodeLib.QuickCodeList()
+        Dim matchingQuickCodes As New QuickCodeLib.QuickCodeList()
 
         ' A single pass cannot filter by priority, because the highest priority can rise after
         ' lower items were already merged. With priorities 1, 3, 2 in that order, 1 and 3 are
@@ -331,64 +329,62 @@ Public Class Connect
                 End If
 
                 If qc.Priority >= highestMatchingPriority Then
-                    possiblysensibleCodeSnippets.MergeItem(qc)
+                    matchingQuickCodes.MergeItem(qc)
                 End If
             End If
         Next qc
 
-        Dim flag As Boolean
+        Dim removedOne As Boolean
         ' Removing an item while a For Each runs over the same list breaks the enumeration, so
         ' each pass removes at most one item and then starts over. The loop ends on the first
         ' pass that removes nothing.
         Do
-            flag = False
+            removedOne = False
 
-            For Each qc As QuickCodeLib.QuickCode In possiblysensibleCodeSnippets.QuickCodes()
+            For Each qc As QuickCodeLib.QuickCode In matchingQuickCodes.QuickCodes()
                 If qc.Priority < highestMatchingPriority Then
-                    possiblysensibleCodeSnippets.Remove(qc.Key)
-                    flag = True
+                    matchingQuickCodes.Remove(qc.Key)
+                    removedOne = True
                     Exit For
                 End If
             Next
 
-            If Not flag Then
+            If Not removedOne Then
                 Exit Do
             End If
         Loop
 
-        Dim nominatedCodeSnippet As QuickCodeLib.QuickCode
+        Dim chosenQuickCode As QuickCodeLib.QuickCode
         ' No match leaves nothing to insert. One match is used directly, and several let the
         ' user choose, where Cancel also inserts nothing.
-        If possiblysensibleCodeSnippets.Count = 0 Then
-            nominatedCodeSnippet = Nothing
-        ElseIf possiblysensibleCodeSnippets.Count = 1 Then
-            nominatedCodeSnippet = CType(possiblysensibleCodeSnippets.GetByIndex(0), QuickCodeLib.QuickCode)
+        If matchingQuickCodes.Count = 0 Then
+            chosenQuickCode = Nothing
+        ElseIf matchingQuickCodes.Count = 1 Then
+            chosenQuickCode = CType(matchingQuickCodes.GetByIndex(0), QuickCodeLib.QuickCode)
         Else
-            needsToPopupLists = True
             Dim qcpf As New QuickCodePopupForm
             qcpf.ExceptionHandler = exceptionHandler
             qcpf.Source = source
             qcpf.Language = lang
-            qcpf.QuickCodeList = possiblysensibleCodeSnippets
+            qcpf.QuickCodeList = matchingQuickCodes
             If qcpf.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-                nominatedCodeSnippet = qcpf.QuickCode
+                chosenQuickCode = qcpf.QuickCode
             Else
-                nominatedCodeSnippet = Nothing
+                chosenQuickCode = Nothing
             End If
             ' A form shown with ShowDialog is not disposed on close, so it is disposed here.
             qcpf.Dispose()
-            qcpf = Nothing
         End If
 
-        Dim doneIt As Boolean = False
+        Dim inserted As Boolean = False
         'try fancy code
-        If nominatedCodeSnippet IsNot Nothing Then
+        If chosenQuickCode IsNot Nothing Then
             Dim selectedQuickCodeResult As QuickCodeLib.QuickCodeResult = _
-                nominatedCodeSnippet.Expand(source, lang)
+                chosenQuickCode.Expand(source, lang)
 
             ' Expand may return Nothing, which ends in a beep like no match.
             If Not selectedQuickCodeResult Is Nothing Then
-                Dim textOfIndentationChangeSinceLanguageServicesSuckAtKeepingUpWithTheTimes As String
+                Dim indentUnit As String
                 Dim vsIDELanguage As String = applicationObject.ActiveDocument.Language
                 ' An empty language name has no TextEditor property page of its own, so the
                 ' PlainText settings are used.
@@ -399,9 +395,9 @@ Public Class Connect
                 ' for this language. It is a tab if InsertTabs is set, otherwise IndentSize
                 ' spaces, so IndentSize 4 gives "    ".
                 If CType(applicationObject.Properties("TextEditor", vsIDELanguage).Item("InsertTabs").Value, Boolean) Then
-                    textOfIndentationChangeSinceLanguageServicesSuckAtKeepingUpWithTheTimes = vbTab
+                    indentUnit = vbTab
                 Else
-                    textOfIndentationChangeSinceLanguageServicesSuckAtKeepingUpWithTheTimes = New String(" "c, Integer.Parse(applicationObject.Properties("TextEditor", vsIDELanguage).Item("IndentSize").Value.ToString()))
+                    indentUnit = New String(" "c, Integer.Parse(applicationObject.Properties("TextEditor", vsIDELanguage).Item("IndentSize").Value.ToString()))
                 End If
 
                 If interactive Then
@@ -410,19 +406,19 @@ Public Class Connect
                     ' expansion.
                     selection.StartOfLine(vsStartOfLineOptions.vsStartOfLineOptionsFirstColumn, False)
                     selection.EndOfLine(True)
-                    selection.Insert(selectedQuickCodeResult.ToString(textOfIndentationChangeSinceLanguageServicesSuckAtKeepingUpWithTheTimes, indentationPart), vsInsertFlags.vsInsertFlagsInsertAtEnd)
+                    selection.Insert(selectedQuickCodeResult.ToString(indentUnit, indentationPart), vsInsertFlags.vsInsertFlagsInsertAtEnd)
                 Else
                     'switch off auto-indenting temporarily because it starts doing its 
                     'forensic "benefiting the user" stuff (+++) as soon as we insert a 
                     'carriage return which prevents us, basically FORCING us into creating
                     'crappy IDE code that sucks cos it crams parameters all the way over
                     'to the right and who wants that? fuck you microsoft!
-                    Dim oldAutoIndentSetting As Integer = CType(Integer.Parse(applicationObject.Properties("TextEditor", vsIDELanguage).Item("IndentStyle").Value.ToString()), Integer)
+                    Dim oldAutoIndentSetting As Integer = Integer.Parse(applicationObject.Properties("TextEditor", vsIDELanguage).Item("IndentStyle").Value.ToString())
                     applicationObject.Properties("TextEditor", vsIDELanguage).Item("IndentStyle").Value = vsIndentStyle.vsIndentStyleNone
 
                     selection.Delete(1)
                     Dim cp As EditPoint = selection.ActivePoint.CreateEditPoint
-                    cp.Insert(selectedQuickCodeResult.ToString(textOfIndentationChangeSinceLanguageServicesSuckAtKeepingUpWithTheTimes, indentationPart))
+                    cp.Insert(selectedQuickCodeResult.ToString(indentUnit, indentationPart))
 
                     'revert to former auto-indenting glory
                     applicationObject.Properties("TextEditor", vsIDELanguage).Item("IndentStyle").Value = oldAutoIndentSetting
@@ -436,17 +432,17 @@ Public Class Connect
                     selection.GotoLine(Line, False)
                 End If
 
-                doneIt = True
+                inserted = True
             End If
         End If
 
-        If Not doneIt Then
+        If Not inserted Then
             If interactive Then
                 Beep()
             End If
         End If
 
-        If doneIt Then
+        If inserted Then
             numInsertions += 1
 
             ' A fresh Random returns 0, 1 or 2 here, so after roughly one successful insertion
