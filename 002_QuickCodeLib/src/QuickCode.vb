@@ -117,17 +117,15 @@ Public Class QuickCode
     ''' </summary>
     Private Shared Sub FillLanguages()
         If m_Languages.Count = 0 Then
-            Dim KnownLanguages As New Config(False)
-            Dim cLanguage As ConfigLanguage
+            Dim languageConfig As New Config(False)
 
             ' note that we are using merely a SAFE version of Config here (to learn the filname extensions and comment delimiters
-            cLanguage = KnownLanguages.KnownLanguages(5)
-            m_Languages.Add(New QuickCodeLanguage("C#", "C#", ".cs", KnownLanguages.KnownLanguages(5), "CSharp"))
-            m_Languages.Add(New QuickCodeLanguage("VB", "VB.NET", ".vb", KnownLanguages.KnownLanguages(3), "Basic"))
+            m_Languages.Add(New QuickCodeLanguage("C#", "C#", ".cs", languageConfig.KnownLanguages(5), "CSharp"))
+            m_Languages.Add(New QuickCodeLanguage("VB", "VB.NET", ".vb", languageConfig.KnownLanguages(3), "Basic"))
             m_Languages.Add(New QuickCodeLanguage("J#", "J#", ".jsl", Nothing, "Visual JSharp"))
-            m_Languages.Add(New QuickCodeLanguage("HTML", "HTML", ".aspx;.asp;.htm;.html;.xml", KnownLanguages.KnownLanguages(2), "HTML/XML"))
-            m_Languages.Add(New QuickCodeLanguage("XML", "XML", ".xml;.config", KnownLanguages.KnownLanguages(4), "XML"))
-            m_Languages.Add(New QuickCodeLanguage("*", "Other", "", KnownLanguages.KnownLanguages(0), "")) ' Actually this is just a (safe?) guess
+            m_Languages.Add(New QuickCodeLanguage("HTML", "HTML", ".aspx;.asp;.htm;.html;.xml", languageConfig.KnownLanguages(2), "HTML/XML"))
+            m_Languages.Add(New QuickCodeLanguage("XML", "XML", ".xml;.config", languageConfig.KnownLanguages(4), "XML"))
+            m_Languages.Add(New QuickCodeLanguage("*", "Other", "", languageConfig.KnownLanguages(0), "")) ' Actually this is just a (safe?) guess
         End If
     End Sub
 
@@ -227,7 +225,6 @@ Public Class QuickCode
         Me.Description = description
         Me.Pattern = pattern
         Me.Priority = priority
-        Me.Description = description
     End Sub
 
     Public Sub New()
@@ -292,7 +289,7 @@ Public Class QuickCode
         Dim cSpecialChar As Char
         Dim iResultStartIndex As Integer = 0
         Dim sResult As String = ""
-        Dim sClass As String = patternIn
+        Dim sEscapedPattern As String = patternIn
         ' Escaping the backslash later would double the backslashes added for the other
         ' characters. "%" is not escaped, so "%{x}%" becomes "%\{x\}%", which the second loop
         ' searches for.
@@ -301,29 +298,27 @@ Public Class QuickCode
         argList = New Hashtable
 
         For Each cSpecialChar In sSpecialChars
-            sClass = sClass.Replace(cSpecialChar.ToString, "\" & cSpecialChar)
+            sEscapedPattern = sEscapedPattern.Replace(cSpecialChar.ToString, "\" & cSpecialChar)
         Next
 
         ' replace variables with match groups
         Dim iVariableStartIndex As Integer = -1
         Dim iVariableEndIndex As Integer
         Dim sVariable As String
-        Dim iLiteralEndIndex As Integer
-        Dim sLiteral As String
         Do
-            iVariableStartIndex = sClass.IndexOf("%%", iVariableStartIndex + 1)
+            iVariableStartIndex = sEscapedPattern.IndexOf("%%", iVariableStartIndex + 1)
             If iVariableStartIndex > -1 Then
-                iVariableEndIndex = sClass.IndexOf("%%", iVariableStartIndex + 1)
+                iVariableEndIndex = sEscapedPattern.IndexOf("%%", iVariableStartIndex + 1)
                 If iVariableEndIndex > -1 Then
                     ' Each "%%name%%" becomes a lazy named group. The name is used as written as a
                     ' regex group name, so it must be a valid .NET group name or the Regex
                     ' constructor throws. argList maps the lowercased name to the name as written,
                     ' and a repeated name is recorded once.
-                    sVariable = sClass.Substring(iVariableStartIndex + 2, iVariableEndIndex - iVariableStartIndex - 2)
+                    sVariable = sEscapedPattern.Substring(iVariableStartIndex + 2, iVariableEndIndex - iVariableStartIndex - 2)
                     If Not (argList.ContainsKey(sVariable.ToLower)) Then
                         argList.Add(sVariable.ToLower, sVariable)
                     End If
-                    sResult &= sClass.Substring(iResultStartIndex, iVariableStartIndex - iResultStartIndex) & "(?<" & sVariable & ">.+?)"
+                    sResult &= sEscapedPattern.Substring(iResultStartIndex, iVariableStartIndex - iResultStartIndex) & "(?<" & sVariable & ">.+?)"
                     iResultStartIndex = iVariableEndIndex + 2
                     ' Searching resumes after the closing marker so it is not taken as the opening
                     ' of the next variable. An opening "%%" without a closing one stays literal
@@ -334,27 +329,27 @@ Public Class QuickCode
                 End If
             Else
                 ' all variables have been replaced
-                sResult &= sClass.Substring(iResultStartIndex)
+                sResult &= sEscapedPattern.Substring(iResultStartIndex)
                 Exit Do
             End If
         Loop
 
-        sClass = sResult
+        sEscapedPattern = sResult
         sResult = ""
         iVariableStartIndex = -1
         iResultStartIndex = 0
 
         ' handle variables of the form %\{variable\}%
         Do
-            iVariableStartIndex = sClass.IndexOf("%\{", iVariableStartIndex + 1)
+            iVariableStartIndex = sEscapedPattern.IndexOf("%\{", iVariableStartIndex + 1)
             If iVariableStartIndex > -1 Then
-                iVariableEndIndex = sClass.IndexOf("\}%", iVariableStartIndex + 1)
+                iVariableEndIndex = sEscapedPattern.IndexOf("\}%", iVariableStartIndex + 1)
                 If iVariableEndIndex > -1 Then
-                    Dim sVariable1 As String = sClass.Substring(iVariableStartIndex + 3, iVariableEndIndex - iVariableStartIndex - 3)
-                    If Not (argList.ContainsKey(sVariable1.ToLower)) Then
-                        argList.Add(sVariable1.ToLower, sVariable1)
+                    sVariable = sEscapedPattern.Substring(iVariableStartIndex + 3, iVariableEndIndex - iVariableStartIndex - 3)
+                    If Not (argList.ContainsKey(sVariable.ToLower)) Then
+                        argList.Add(sVariable.ToLower, sVariable)
                     End If
-                    sResult &= sClass.Substring(iResultStartIndex, iVariableStartIndex - iResultStartIndex) & "(?<" & sVariable1 & ">.+?)"
+                    sResult &= sEscapedPattern.Substring(iResultStartIndex, iVariableStartIndex - iResultStartIndex) & "(?<" & sVariable & ">.+?)"
                     iResultStartIndex = iVariableEndIndex + 3
                     iVariableStartIndex = iVariableEndIndex
                 Else
@@ -362,7 +357,7 @@ Public Class QuickCode
                 End If
             Else
                 ' all variables have been replaced
-                sResult &= sClass.Substring(iResultStartIndex)
+                sResult &= sEscapedPattern.Substring(iResultStartIndex)
                 Exit Do
             End If
         Loop
@@ -450,38 +445,36 @@ Public Class QuickCode
             Dim arglistRemoveKeys As New ArrayList
             Dim sExpansionBody As String = Expansion(language.Key)
 
-            For Each sKey1 As String In argList.Keys
-                Dim sKey2 As String = CStr(argList(sKey1))
+            For Each sPatternVariable As String In argList.Keys
+                Dim sGroupName As String = CStr(argList(sPatternVariable))
 
-                For Each sKey1a As String In expansionArgList.Keys
-                    If Not IsNothing(expansionArgList(sKey1a)) Then
-                        Dim sVar As String = CStr(expansionArgList(sKey1a))
+                For Each sMarker As String In expansionArgList.Keys
+                    If Not IsNothing(expansionArgList(sMarker)) Then
+                        Dim sMarkerVariable As String = CStr(expansionArgList(sMarker))
 
                         ' Both sides are lowercase, so expansion variables match pattern variables
                         ' regardless of case. The capture is read with the name as written in the
                         ' pattern, which is the group name.
-                        If sVar = sKey1 Then
+                        If sMarkerVariable = sPatternVariable Then
 
-                            Dim sExpansion As String = sKey1a
-
-                            Dim sText As String = cRegExResults.Groups(sKey2).Value
+                            Dim sText As String = cRegExResults.Groups(sGroupName).Value
 
                             ' Modifiers are case-sensitive. ":U" upper-cases all of the text and
                             ' ":u" only its first character; ":L" and ":l" do the same for lower
                             ' case. "%%name:u%%" with the capture "foo" gives "Foo".
-                            If sExpansion.EndsWith(":U") Then
+                            If sMarker.EndsWith(":U") Then
                                 sText = sText.ToUpper()
-                            ElseIf sExpansion.EndsWith(":u") Then
+                            ElseIf sMarker.EndsWith(":u") Then
                                 sText = MakeU(sText)
-                            ElseIf sExpansion.EndsWith(":L") Then
+                            ElseIf sMarker.EndsWith(":L") Then
                                 sText = sText.ToLower()
-                            ElseIf sExpansion.EndsWith(":l") Then
+                            ElseIf sMarker.EndsWith(":l") Then
                                 sText = MakeL(sText)
                             End If
 
                             ' Every occurrence of the same marker is substituted.
-                            sExpansionBody = sExpansionBody.Replace("%%" & sExpansion & "%%", sText)
-                            arglistRemoveKeys.Add(sKey1a)
+                            sExpansionBody = sExpansionBody.Replace("%%" & sMarker & "%%", sText)
+                            arglistRemoveKeys.Add(sMarker)
                         End If
                     End If
                 Next

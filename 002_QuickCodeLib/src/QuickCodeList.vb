@@ -54,8 +54,6 @@ Public Class QuickCodeList
         doc.PreserveWhitespace = False
         doc.Load(xmlReader)
 
-        Dim attribs As ArrayList = New ArrayList()
-
         For Each node As XmlNode In doc.ChildNodes
             If node.Name = "quickcodes" Then
                 For Each childnode As XmlNode In node.ChildNodes
@@ -86,7 +84,7 @@ Public Class QuickCodeList
                                 language = expansionnode.Attributes("language").Value
                                 expansion = expansionnode.FirstChild.Value
 
-                                If expansion.StartsWith(Chr(13) & Chr(10)) AndAlso expansion.EndsWith(Chr(13) & Chr(10)) Then
+                                If expansion.StartsWith(vbCrLf) AndAlso expansion.EndsWith(vbCrLf) Then
                                     expansion = expansion.Substring(2, expansion.Length - 4)
                                 End If
 
@@ -170,7 +168,7 @@ Public Class QuickCodeList
                 If qc(lang.Key) <> "" Then
                     xmlWriter.WriteStartElement("expansion")
                     xmlWriter.WriteAttributeString("language", lang.Key)
-                    xmlWriter.WriteCData(Chr(13) & Chr(10) & qc(lang.Key) & Chr(13) & Chr(10))
+                    xmlWriter.WriteCData(vbCrLf & qc(lang.Key) & vbCrLf)
                     xmlWriter.WriteEndElement()
                 End If
 

@@ -22,17 +22,17 @@ Public Class QuickCodeResult
         Dim result As String = ""
         Dim linenum As Integer
         For Each line As String In m_lines
-            Dim l As String = ""
+            Dim indentation As String = ""
             Dim numtabs As Integer = 0
             For i As Integer = 0 To line.Length - 1
                 If line(i) = " " Then
-                    l &= tab
+                    indentation &= tab
                     numtabs += 1
                 Else
                     Exit For
                 End If
             Next
-            line = l + line.Substring(numtabs)
+            line = indentation + line.Substring(numtabs)
 
             'see if the %. insertion point is in the string
             If line.IndexOf("%.") > -1 Then
@@ -42,13 +42,13 @@ Public Class QuickCodeResult
                 line = line.Remove(m_cursorColumnOffset, 2)
             End If
 
-            result &= prefix & line & Chr(13) & Chr(10)
+            result &= prefix & line & vbCrLf
 
             linenum += 1
         Next
 
         'remove the last cr lf
-        If result.EndsWith(Chr(13) & chr(10)) Then
+        If result.EndsWith(vbCrLf) Then
             result = result.Substring(0, result.Length - 2)
         End If
 
