@@ -200,8 +200,7 @@ Friend Class EditForm
                 Next iLanguage
 
                 ' Selects by the edited key, which may differ from the key before editing.
-                Dim strName As String = quickCodeDetailsForm.QuickCode.Key
-                RefreshList(strName)
+                RefreshList(quickCodeDetailsForm.QuickCode.Key)
                 UpdateUI()
                 m_bMustSave = True
             End If
@@ -427,7 +426,7 @@ Friend Class EditForm
     End Sub
 
     Private Sub HlpButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles HlpButton.Click
-        System.Windows.Forms.Help.ShowHelp(CType(Me, System.Windows.Forms.Control), HelpProvider.HelpNamespace, System.Windows.Forms.HelpNavigator.TableOfContents)
+        System.Windows.Forms.Help.ShowHelp(Me, HelpProvider.HelpNamespace, System.Windows.Forms.HelpNavigator.TableOfContents)
     End Sub
 
     Private Sub EditForm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown

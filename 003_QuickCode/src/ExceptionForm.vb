@@ -13,12 +13,12 @@ Partial Public Class ExceptionForm
     Private Sub UpdateLayout()
         ' Setting ClientSize below raises Resize, which calls back in here; this flag stops that
         ' re-entry.
-        Static static_doUpdateLayout_InProgress As Boolean = False
+        Static updateInProgress As Boolean = False
         'if we're already in the process of updating the layout, don't bother going in again
         'infinite recursion is always bad
-        If static_doUpdateLayout_InProgress Then Exit Sub
+        If updateInProgress Then Exit Sub
         'set the flag to indicate that we're doing the update
-        static_doUpdateLayout_InProgress = True
+        updateInProgress = True
         Dim oldVisible As Boolean = detailsTextBox.Visible
         Try
             'reset all the anchoring to top
@@ -27,12 +27,10 @@ Partial Public Class ExceptionForm
             ' below; full anchoring is restored afterwards.
             detailsTextBox.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left
 
-            'get the size of the control to work out what will fit
-            Dim messageTextBoxClientSize As Integer = messageTextBox.ClientSize.Height
             Dim g As Drawing.Graphics = CreateGraphics()
             ' Measure at 90% of the box width with a 2000 height cap, e.g. a width of 264 measures
             ' at 237.6.
-            Dim sz As SizeF = New SizeF(CType(messageTextBox.ClientSize.Width * 0.9F, Single), 2000)
+            Dim sz As SizeF = New SizeF(messageTextBox.ClientSize.Width * 0.9F, 2000)
             Dim newSize As SizeF = g.MeasureString(messageTextBox.Text, messageTextBox.Font, sz)
             g.Dispose()
             ' Pad the measured height by 10%, e.g. 13 becomes 14.
@@ -54,7 +52,7 @@ Partial Public Class ExceptionForm
         Catch
         Finally
             ' Cleared in Finally so an exception cannot block every later layout.
-            static_doUpdateLayout_InProgress = False
+            updateInProgress = False
         End Try
     End Sub
 

@@ -14,6 +14,5 @@ Public Class QCExceptionHandler
         exceptionForm.detailsTextBox.Text = ExceptionUtil.ExceptionDump(e)
         exceptionForm.ShowDialog()
         exceptionForm.Dispose()
-        exceptionForm = Nothing
     End Sub
 End Class

@@ -11,7 +11,7 @@ Friend Class QCListControl
     End Sub
 
     Public Sub New()
-        MyBase.new()
+        MyBase.New()
     End Sub
 
     Private m_list As QuickCodeList
@@ -45,7 +45,7 @@ Friend Class QCListControl
             SelectedQuickCode = Nothing
         Else
             ' The entry is looked up in the list by its Key.
-            SelectedQuickCode = m_list(CObj(Me.SelectedValue))
+            SelectedQuickCode = m_list(Me.SelectedValue)
         End If
     End Function
 

@@ -77,10 +77,6 @@ Friend Class TestQuickCodeForm
     '
     Private Sub TextBoxSource_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxSource.TextChanged
         Try
-            ' Remember the current selection
-            Dim selStart As Integer = TextBoxSource.SelectionStart
-            Dim selLength As Integer = TextBoxSource.SelectionLength
-
             Expand()
 
             TextBoxSource.Focus()
