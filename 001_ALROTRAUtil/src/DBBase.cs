@@ -19,9 +19,7 @@ namespace ALROTRA.Util{
 		protected SqlDataAdapter CreateDataAdapter(SqlConnection conn, SqlTransaction tran)
 		{
 			SqlCommand selectCmd = DefaultSelectCommand(conn, tran);
-			SqlDataAdapter myDA = CreateDataAdapter(selectCmd);
-
-			return myDA;
+			return CreateDataAdapter(selectCmd);
 		}
 
 		protected virtual SqlDataAdapter CreateDataAdapter(SqlCommand selectCmd)
@@ -42,8 +40,7 @@ namespace ALROTRA.Util{
 		protected SqlDataAdapter CreateDataAdapterWithoutConcurrencyCheck(SqlConnection conn, SqlTransaction tran)
 		{
 			SqlCommand selectCmd = DefaultSelectCommand(conn, tran);
-			SqlDataAdapter myDA = CreateDataAdapterWithoutConcurrencyCheck(selectCmd);
-			return myDA;
+			return CreateDataAdapterWithoutConcurrencyCheck(selectCmd);
 		}
 
 		protected virtual SqlDataAdapter CreateDataAdapterWithoutConcurrencyCheck(SqlCommand selectCmd)
@@ -80,8 +77,7 @@ namespace ALROTRA.Util{
 		protected virtual SqlCommand DefaultSelectCommand(SqlConnection conn, SqlTransaction tran)
 		{
 			// TableName is concatenated into the SQL, so it has to be a valid table identifier.
-			SqlCommand selectCmd = new SqlCommand("select * from " + TableName, conn, tran);
-			return selectCmd;
+			return new SqlCommand("select * from " + TableName, conn, tran);
 		}		
 
 		public virtual  void FillDataTable(DataSet ds, SqlConnection conn, SqlTransaction tran, bool addMissingSchema)
@@ -117,8 +113,7 @@ namespace ALROTRA.Util{
 			parm.SqlDbType = SqlDbType.VarChar;
 			// The size is the value length plus one, for example "ABC" gives Size 4. An empty
 			// string gives Size 1, and a null colValue throws here.
-			int length = colValue.Length + 1;
-			parm.Size = length;
+			parm.Size = colValue.Length + 1;
             parm.Value = colValue;
 			FillDataTableByFilter(ds, conn, tran, colName, parm);
 		}
@@ -127,8 +122,7 @@ namespace ALROTRA.Util{
 		{
 			SqlParameter parm = new SqlParameter();
 			parm.SqlDbType = SqlDbType.VarChar;
-			int length = colValue.Length + 1;
-			parm.Size = length;
+			parm.Size = colValue.Length + 1;
             parm.Value = colValue;
 			FillDataTableByFilter(ds, conn, tran, colName, parm, "", false, filterOperator);
 		}
@@ -149,8 +143,7 @@ namespace ALROTRA.Util{
 
 		public virtual void FillDataTableByFilter(DataSet ds, SqlConnection conn, SqlTransaction tran, string colName, SqlParameter filterParam)
 		{
-			string orderBy="";
-			FillDataTableByFilter(ds, conn, tran, colName, filterParam, orderBy, false);
+			FillDataTableByFilter(ds, conn, tran, colName, filterParam, "", false);
 		}
 
 		public virtual void FillDataTableByFilter(DataSet ds, SqlConnection conn, SqlTransaction tran, string colName, SqlParameter filterParam, string orderBy, bool addMissingSchema, string filterOperator)

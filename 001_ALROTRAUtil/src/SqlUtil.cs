@@ -22,7 +22,7 @@ namespace ALROTRA.Util
 			// The new command keeps the source's connection and transaction, so it runs in the
 			// same scope as the builder-generated one.
 			SqlCommand newCmd = new SqlCommand(source.CommandText, source.Connection, source.Transaction);
-			System.Data.SqlClient.SqlParameter[] arr = (System.Data.SqlClient.SqlParameter[])Array.CreateInstance(typeof(System.Data.SqlClient.SqlParameter), source.Parameters.Count);
+			SqlParameter[] arr = new SqlParameter[source.Parameters.Count];
 			source.Parameters.CopyTo(arr, 0);
 			// The source is emptied first because a SqlParameter may belong to only one collection
 			// at a time; adding it to newCmd while still in source would throw.

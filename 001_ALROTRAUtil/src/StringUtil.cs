@@ -86,7 +86,7 @@ namespace ALROTRA.Util
 					list.Add(s.Substring(i + 1, endpos - i - 1));
 					i = endpos + 1;
 				} else {
-					// it is not exoded
+					// it is not encoded
 					int endpos = i + 1;
 					for(; endpos < s.Length && delimiters.IndexOf(s[endpos]) < 0; ++endpos) {}
 					list.Add(s.Substring(i, endpos - i));

@@ -22,7 +22,7 @@ namespace ALROTRA.Util
 			{
 				object o = ViewState["RO"];
 				// Defaults to editable when never set.
-				return (o != null && (bool)o == true);
+				return (o != null && (bool)o);
 			}
 			set
 			{

@@ -63,8 +63,7 @@ namespace ALROTRA.Util
 					System.Web.UI.WebControls.Image theImage = control as System.Web.UI.WebControls.Image;
 					if (theImage != null)
 					{
-						int nextIndex = (i + 1);
-						System.Web.UI.LiteralControl literal = theImage.Parent.Controls[nextIndex] as System.Web.UI.LiteralControl;
+						System.Web.UI.LiteralControl literal = theImage.Parent.Controls[i + 1] as System.Web.UI.LiteralControl;
 						if (literal != null)
 						{
 							StringBuilder literalText = new StringBuilder(literal.Text);
